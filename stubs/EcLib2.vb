@@ -1,7 +1,6 @@
 ' Stand-in for the EcLib2 library, which is not to be had here: only the members that
 ' Form1 calls, written from their callers.
 Imports System.Data.OleDb
-Imports System.IO
 
 Namespace Global.EcLib2.Valvano
 
