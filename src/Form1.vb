@@ -12,7 +12,7 @@ Public Class Form1
         Dim PathArchUtente As String = String.Empty
         Dim dtrMyDataReader As OleDbDataReader = Nothing
         Dim sSql As String = String.Empty
-        Dim Strings As String = String.Empty
+        Dim sErrore As String = String.Empty
         Dim dTable As DataTable
         Dim drRow As DataRow
 
@@ -29,9 +29,9 @@ Public Class Form1
         Using cnDB As New OleDbConnection
             txtLog.Text &= "Apertura UsLibrary.data con Microsoft.ACE.OLEDB.12.0" & vbCrLf
             Try
-                ' A True result means the open failed, and the message is left in Strings.
-                If EcDataObj.EcDatabase(cnDB, "Microsoft.ACE.OLEDB.12.0", PathArchUtente & "UsLibrary.data", "admin", "<DB_PASSWORD>", Strings) Then
-                    Throw New Exception(Strings)
+                ' A True result means the open failed, and the message is left in sErrore.
+                If EcDataObj.EcDatabase(cnDB, "Microsoft.ACE.OLEDB.12.0", PathArchUtente & "UsLibrary.data", "admin", "<DB_PASSWORD>", sErrore) Then
+                    Throw New Exception(sErrore)
                 End If
                 txtLog.Text &= "OK" & vbCrLf
 
@@ -44,8 +44,8 @@ Public Class Form1
             Try
                 Dim sVersione As String = "Empty"
                 sSql = "SELECT Versione FROM Versione"
-                If EcDataObj.EcForwardOnly(dtrMyDataReader, sSql, cnDB, Strings) Then
-                    Throw New Exception(Strings)
+                If EcDataObj.EcForwardOnly(dtrMyDataReader, sSql, cnDB, sErrore) Then
+                    Throw New Exception(sErrore)
                 End If
                 ' With no rows the log shows "Empty", and a null value shows "DBNULL".
                 If dtrMyDataReader.Read Then
@@ -87,8 +87,8 @@ Public Class Form1
         Using cnDB2 As New OleDbConnection
             txtLog.Text &= "Apertura EcDitte.dat con Microsoft.Jet.OLEDB.4.0" & vbCrLf
             Try
-                If EcDataObj.EcDatabase(cnDB2, "Microsoft.Jet.OLEDB.4.0", PathArchUtente & "EcDitte.dat", "", "<ARCHIVE_PASSWORD>", Strings) Then
-                    Throw New Exception(Strings)
+                If EcDataObj.EcDatabase(cnDB2, "Microsoft.Jet.OLEDB.4.0", PathArchUtente & "EcDitte.dat", "", "<ARCHIVE_PASSWORD>", sErrore) Then
+                    Throw New Exception(sErrore)
                 End If
                 txtLog.Text &= "OK" & vbCrLf
 
@@ -100,9 +100,9 @@ Public Class Form1
             Try
                 Dim sVersione As String = "Empty"
                 sSql = "SELECT Versione FROM _DBInfo"
-                ' True again means failure, with the message in Strings.
-                If EcDataObj.EcForwardOnly(dtrMyDataReader, sSql, cnDB2, Strings) Then
-                    Throw New Exception(Strings)
+                ' True again means failure, with the message in sErrore.
+                If EcDataObj.EcForwardOnly(dtrMyDataReader, sSql, cnDB2, sErrore) Then
+                    Throw New Exception(sErrore)
                 End If
                 If dtrMyDataReader.Read Then
                     sVersione = EcBase.NullDef(dtrMyDataReader("Versione"), "DBNULL")
