@@ -62,7 +62,6 @@ Public Class Form1
 
             txtLog.Text &= vbCrLf & "Estrazione lista tabelle:" & vbCrLf
             Try
-                dTable = Nothing
                 ' The four Nothing restrictions leave catalog, schema, name and type unfiltered.
                 ' Column 2 is TABLE_NAME and column 3 is TABLE_TYPE.
                 dTable = cnDB.GetOleDbSchemaTable(OleDb.OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, Nothing})
